@@ -45,8 +45,13 @@ Public Class ucTransaction
             ' Loads settings before the value is stored; if the host returns no settings this
             ' throws and the old transaction stays in place.
             GetSettings()
+            If _oTransaction IsNot Nothing Then
+                RemoveHandler _oTransaction.TransactionLinesChanged, AddressOf TranLinesChanged
+            End If
             _oTransaction = value
-            AddHandler _oTransaction.TransactionLinesChanged, AddressOf TranLinesChanged
+            If _oTransaction IsNot Nothing Then
+                AddHandler _oTransaction.TransactionLinesChanged, AddressOf TranLinesChanged
+            End If
             RowChanged(Nothing)
         End Set
     End Property
@@ -186,12 +191,12 @@ Public Class ucTransaction
     End Property
     Public ReadOnly Property AboutDate As Date Implements J2BasePI.iJ2BasePI.AboutDate
         Get
-            Return Assembly.GetExecutingAssembly().LastWriteTime
+            Return IO.File.GetLastWriteTime(Assembly.GetExecutingAssembly().Location)
         End Get
     End Property
     Public ReadOnly Property AboutVersion As Version Implements J2BasePI.iJ2BasePI.AboutVersion
         Get
-            Return Assembly.GetExecutingAssembly().AssemblyVersion
+            Return Assembly.GetExecutingAssembly().GetName().Version
         End Get
     End Property
     Public ReadOnly Property DLLFile As String Implements J2BasePI.iJ2BasePI.DLLFile

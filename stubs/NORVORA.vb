@@ -1,8 +1,5 @@
 ' Stand-in for NORVORA, the host program's library, which can't be had here: its themed
-' controls as the plain Windows Forms ones, the host's list of loaded plug-ins, and the
-' Assembly extensions that the plug-in calls.
-Imports System.Reflection
-Imports System.Runtime.CompilerServices
+' controls as the plain Windows Forms ones and the host's list of loaded plug-ins.
 
 Namespace NORVORA
     Public Class myUserControl
@@ -37,17 +34,5 @@ Namespace NORVORA
 
     Public Module Project_Public
         Public oApp As New clsApp
-    End Module
-
-    Public Module AssemblyExtensions
-        <Extension()>
-        Public Function LastWriteTime(oAssembly As Assembly) As Date
-            Return IO.File.GetLastWriteTime(oAssembly.Location)
-        End Function
-
-        <Extension()>
-        Public Function AssemblyVersion(oAssembly As Assembly) As Version
-            Return oAssembly.GetName().Version
-        End Function
     End Module
 End Namespace
