@@ -1,6 +1,5 @@
 ' Stand-in for NORVORA, the host program's library, which can't be had here: its themed
 ' controls as the plain Windows Forms ones and the host's list of loaded plug-ins.
-
 Namespace NORVORA
     Public Class myUserControl
         Inherits UserControl
