@@ -61,35 +61,35 @@ Public Class ucTransaction
     ''' other combination keeps the banner hidden.
     ''' </summary>
     Public Function ShowUserControl(Ledger As enumLedger, SubLedger As enumSubLedger) As Boolean Implements IBSPI.iTransaction.ShowUserControl
-        Dim bFalse As Boolean = True
+        Dim bHide As Boolean = True
         GetSettings()
         Select Case Ledger
             Case enumLedger.Sales
                 Select Case SubLedger
                     Case enumSubLedger.Actuals
-                        bFalse = Not _Settings.ShowInSalesTransactions
+                        bHide = Not _Settings.ShowInSalesTransactions
                     Case enumSubLedger.Delivery
-                        bFalse = Not _Settings.ShowInSalesDeliveryTransactions
+                        bHide = Not _Settings.ShowInSalesDeliveryTransactions
                     Case enumSubLedger.Order
-                        bFalse = Not _Settings.ShowInSalesOrderTransactions
+                        bHide = Not _Settings.ShowInSalesOrderTransactions
                     Case Else
-                        bFalse = True
+                        bHide = True
                 End Select
             Case enumLedger.Purchase
                 Select Case SubLedger
                     Case enumSubLedger.Actuals
-                        bFalse = Not _Settings.ShowInPurchaseTransactions
+                        bHide = Not _Settings.ShowInPurchaseTransactions
                     Case enumSubLedger.Delivery
-                        bFalse = Not _Settings.ShowInPurchaseDeliveryTransactions
+                        bHide = Not _Settings.ShowInPurchaseDeliveryTransactions
                     Case enumSubLedger.Order
-                        bFalse = Not _Settings.ShowInPurchaseOrderTransactions
+                        bHide = Not _Settings.ShowInPurchaseOrderTransactions
                     Case Else
-                        bFalse = True
+                        bHide = True
                 End Select
             Case Else
-                bFalse = True
+                bHide = True
         End Select
-        Return Not bFalse
+        Return Not bHide
     End Function
 
 #Region "PluginSettings"
