@@ -290,13 +290,13 @@ Public Class ucTransaction
             ' Only items whose ItmType is "S" are read as stock; all others show no status.
             If oItem IsNot Nothing AndAlso oItem.ItemObject IsNot Nothing AndAlso oItem.ItemObject.ItmType = "S" Then
                 ' More than one extra data row throws and is caught, leaving the banner unchanged.
-                Dim oEDVersionData As vExtraDataItemExtraData = CType(oItem.ItemObject, Stock).vExtraDataItemExtraDatas.SingleOrDefault()
-                If oEDVersionData IsNot Nothing Then
+                Dim oExtraData As vExtraDataItemExtraData = CType(oItem.ItemObject, Stock).vExtraDataItemExtraDatas.SingleOrDefault()
+                If oExtraData IsNot Nothing Then
                     Dim oXML As XElement = New XElement(XName.Get("ItemExtraData", ""), "")
                     ' Unparsable EDData falls back to an empty element, so the item shows no
                     ' status instead of failing.
                     Try
-                        oXML = XElement.Parse(oEDVersionData.EDData)
+                        oXML = XElement.Parse(oExtraData.EDData)
                     Catch ex As Exception
                         oXML = New XElement(XName.Get("ItemExtraData", ""), "")
                     End Try
