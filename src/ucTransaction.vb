@@ -300,14 +300,14 @@ Public Class ucTransaction
                     Catch ex As Exception
                         oXML = New XElement(XName.Get("ItemExtraData", ""), "")
                     End Try
-                    Dim IDGUI As Guid
+                    Dim StatusUID As Guid
                     ' Uses only the first child of a single Statuses element. A missing element or
                     ' an empty child gives an empty string, which fails TryParse and leads to no
                     ' status. Two Statuses elements make Single throw.
-                    If Guid.TryParse(oXML.Elements(XName.Get("Statuses", "")).DefaultIfEmpty(New XElement(XName.Get("sub", ""), "")).Single.Elements().DefaultIfEmpty(New XElement(XName.Get("sub", ""), "")).First.Value.Trim, IDGUI) Then
+                    If Guid.TryParse(oXML.Elements(XName.Get("Statuses", "")).DefaultIfEmpty(New XElement(XName.Get("sub", ""), "")).Single.Elements().DefaultIfEmpty(New XElement(XName.Get("sub", ""), "")).First.Value.Trim, StatusUID) Then
                         ' If no status list was loaded, or two statuses share this UID, this
                         ' throws and the outer Catch leaves the banner as it was.
-                        oStatus = _StatusList.Where(Function(f) f.UID.Equals(IDGUI)).SingleOrDefault
+                        oStatus = _StatusList.Where(Function(f) f.UID.Equals(StatusUID)).SingleOrDefault
                     End If
                 End If
             End If
